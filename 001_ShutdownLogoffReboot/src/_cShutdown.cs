@@ -35,5 +35,13 @@ namespace Shutdown_Logoff_Reboot
         object GetProcesses();
         [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6003002A)]
         int KillProcess([In] int lProcessID);
+        [DispId(0x6803001F)]
+        string Platform { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6803001F)] get; }
+        [DispId(0x6803001E)]
+        string System { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6803001E)] get; }
+        [DispId(0x6803001D)]
+        int BuildNumber { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6803001D)] get; }
+        [DispId(0x6803001C)]
+        string WindowsVersion { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6803001C)] get; }
     }
 }

@@ -33,5 +33,15 @@ namespace Shutdown_Logoff_Reboot
         public virtual extern object GetProcesses();
         [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6003002A)]
         public virtual extern int KillProcess([In] int lProcessID);
+        [DispId(0x6803001F)]
+        public virtual extern string Platform { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6803001F)] get; }
+        [DispId(0x6803001E)]
+        public virtual extern string System { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6803001E)] get; }
+        [DispId(0x6803001D)]
+        public virtual extern int BuildNumber { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6803001D)] get; }
+        [DispId(0x6803001C)]
+        public virtual extern string WindowsVersion { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6803001C)] get; }
+        public virtual extern event __cShutdown_ProcessesEventHandler Processes;
+        public virtual extern event __cShutdown_ErrorEventHandler Error;
     }
 }
