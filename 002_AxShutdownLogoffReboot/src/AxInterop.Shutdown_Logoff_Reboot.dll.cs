@@ -221,6 +221,29 @@ namespace AxShutdown_Logoff_Reboot
 			}
 		}
 
+		protected override void CreateHandle()
+		{
+			try
+			{
+				base.CreateHandle();
+			}
+			catch (System.NotSupportedException)
+			{
+				// Where there is no COM, the control is the class registered under its ProgID,
+				// and the multicaster is advised on its connection point directly.
+				if ((this.ocx == null))
+				{
+					this.ocx = ((Shutdown_Logoff_Reboot._cShutdown)(Microsoft.VisualBasic.Interaction.CreateObject("Shutdown_Logoff_Reboot.cShutdown", "")));
+					this.eventMulticaster = new AxcShutdownEventMulticaster(this);
+					System.Guid riid = typeof(Shutdown_Logoff_Reboot.__cShutdown).GUID;
+					System.Runtime.InteropServices.UCOMIConnectionPoint connectionPoint;
+					((System.Runtime.InteropServices.UCOMIConnectionPointContainer)(this.ocx)).FindConnectionPoint(ref riid, out connectionPoint);
+					int pdwCookie;
+					connectionPoint.Advise(this.eventMulticaster, out pdwCookie);
+				}
+			}
+		}
+
 		internal void RaiseOnProcesses(object sender, __cShutdown_ProcessesEvent e)
 		{
 			if ((this.processesHandler != null))

@@ -176,7 +176,7 @@ Friend Class frmMain
             Next i
 
             'Shutdown
-            cShutdown1.ShutDown(0, True)
+            cShutdown1.ShutDown(8, True)
         End If
     End Sub
 
@@ -193,7 +193,7 @@ Friend Class frmMain
     '*****************************************************************************'
     Private Sub cShutdown1_Error(ByVal eventSender As System.Object, ByVal eventArgs As AxShutdown_Logoff_Reboot.__cShutdown_ErrorEvent) Handles cShutdown1.Error
 
-        MsgBox("Error: " & Err.Description & " (" & eventArgs.errNum & ")")
+        MsgBox("Error: " & eventArgs.errDescription & " (" & eventArgs.errNum & ")")
 
     End Sub
 
