@@ -96,11 +96,11 @@ Public Class FrmMainTests
     <Fact>
     Public Sub ProcessButtonCollapsesAndExpandsTheWindow()
         form.cmdProcess.PerformClick()
-        Assert.True(form.ClientSize.Height <= form.lstServices.Top)
+        Assert.InRange(form.ClientSize.Height, form.cmdProcess.Bottom, form.cmdTerminate.Top)
         Assert.Equal("Process >", form.cmdProcess.Text)
         Assert.False(form.Timer1.Enabled)
         form.cmdProcess.PerformClick()
-        Assert.True(form.ClientSize.Height > form.lstServices.Top)
+        Assert.True(form.ClientSize.Height >= form.cmdTerminate.Bottom)
         Assert.Equal("Process <", form.cmdProcess.Text)
         Assert.True(form.Timer1.Enabled)
     End Sub
