@@ -11,10 +11,11 @@ Public Class FrmMainTests
     Private ReadOnly mine As Process = Start("sleep")
     Private ReadOnly form As New frmMain()
     Private ReadOnly output As New StringWriter()
+    ' The answers to the next message boxes; any other is answered OK.
     Private ReadOnly answers As New Queue(Of DialogResult)
     ' The texts of the message boxes answered, in order.
     Private ReadOnly texts As New List(Of String)
-    Private WithEvents answerTimer As New Timer With {.Interval = 50}
+    Private WithEvents answerTimer As New Timer With {.Interval = 50, .Enabled = True}
 
     Public Sub New()
         Console.SetOut(output)
@@ -35,19 +36,11 @@ Public Class FrmMainTests
         Return p
     End Function
 
-    ''' <summary>
-    ''' Answers the message boxes that come, in turn, with these results.
-    ''' </summary>
-    Private Sub Answer(ByVal ParamArray results() As DialogResult)
-        Array.ForEach(results, AddressOf answers.Enqueue)
-        answerTimer.Start()
-    End Sub
-
     Private Sub answerTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles answerTimer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If f.GetType().Name = "MessageBoxForm" AndAlso f.DialogResult = DialogResult.None AndAlso answers.Count > 0 Then
+            If f.GetType().Name = "MessageBoxForm" AndAlso f.DialogResult = DialogResult.None Then
                 texts.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                f.DialogResult = answers.Dequeue()
+                f.DialogResult = If(answers.Count > 0, answers.Dequeue(), DialogResult.OK)
             End If
         Next
     End Sub
@@ -68,7 +61,6 @@ Public Class FrmMainTests
     Public Sub OKSendsTheChosenActionToTheControl()
         For index As Integer = 0 To 4
             form.cmbAction.SelectedIndex = index
-            Answer(DialogResult.OK)
             form.cmdOK.PerformClick()
         Next
         Assert.Equal({"ShutDown waPOWEROFF True", "ShutDown waREBOOT True", "ShutDown waLOGOFF True", "SetSystemPowerState waHIBERNATE True False", "LockComputer"},
@@ -77,7 +69,7 @@ Public Class FrmMainTests
 
     <Fact>
     Public Sub OKAnsweredCancelDoesNothing()
-        Answer(DialogResult.Cancel)
+        answers.Enqueue(DialogResult.Cancel)
         form.cmdOK.PerformClick()
         Assert.Equal({"Are you sure?"}, texts)
         Assert.Equal("", output.ToString())
@@ -116,7 +108,6 @@ Public Class FrmMainTests
 
     <Fact>
     Public Sub TerminateProcessEndsTheSelectedProcess()
-        Answer()
         form.lstServices.SelectedIndex = form.lstServices.Items.IndexOf(Item(mine))
         form.cmdTerminate.PerformClick()
         Assert.True(mine.WaitForExit(5000))
@@ -127,7 +118,6 @@ Public Class FrmMainTests
     <Fact>
     Public Sub TerminateWithNothingSelectedShowsTheErrorThenCannotClose()
         form.lstServices.SelectedIndex = -1
-        Answer(DialogResult.OK, DialogResult.OK)
         form.cmdTerminate.PerformClick()
         Assert.Equal(2, texts.Count)
         Assert.Matches("^Error: \S.* \(-?[1-9][0-9]*\)$", texts(0))
@@ -148,7 +138,7 @@ Public Class FrmMainTests
             If Not own.Contains(text) Then form.lstServices.Items.Remove(text)
         Next
         Assert.Equal(3, form.lstServices.Items.Count)
-        Answer(DialogResult.Yes)
+        answers.Enqueue(DialogResult.Yes)
         form.cmdViolentShutdown.PerformClick()
         Assert.True(mine.WaitForExit(5000) AndAlso other.WaitForExit(5000))
         Assert.False(necessary.HasExited)
@@ -160,7 +150,6 @@ Public Class FrmMainTests
         Assert.Equal(0, form.cShutdown1.Init())
         Assert.False(CBool(form.cShutdown1.CheckLicense()))
         AddHandler form.cShutdown1.Error, Sub(sender, e) e.errNum = 42
-        Answer(DialogResult.OK)
         Assert.Equal(42, form.cShutdown1.KillProcess(Integer.MaxValue))
     End Sub
 End Class
