@@ -75,6 +75,7 @@ Public Class cShutdownStandIn
             errNum = Err.Number
             errDescription = ex.Message
         End Try
+        ' Raised after the Try, where Err is cleared again, as a handler of the real control finds it.
         For Each sink As __cShutdown In sinks.Values.ToArray()
             sink.Error(errNum, errDescription)
         Next
