@@ -20,20 +20,13 @@ Namespace Global.Microsoft.VisualBasic.Compatibility.VB6
             itemNumbers.Add(lst.Items(index), data)
         End Sub
 
-        ''' <summary>
-        ''' An index that holds no item (-1: nothing selected) gives 0.
-        ''' </summary>
         Public Function GetItemData(ByVal lst As ListBox, ByVal index As Integer) As Integer
             Dim data As Object = Nothing
-            If index >= 0 AndAlso index < lst.Items.Count AndAlso itemNumbers.TryGetValue(lst.Items(index), data) Then Return CInt(data)
+            If itemNumbers.TryGetValue(lst.Items(index), data) Then Return CInt(data)
             Return 0
         End Function
 
-        ''' <summary>
-        ''' An index that holds no item (-1: nothing selected) gives "".
-        ''' </summary>
         Public Function GetItemString(ByVal lst As ListBox, ByVal index As Integer) As String
-            If index < 0 OrElse index >= lst.Items.Count Then Return ""
             Return lst.GetItemText(lst.Items(index))
         End Function
 

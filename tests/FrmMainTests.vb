@@ -104,6 +104,14 @@ Public Class FrmMainTests
         form.cmdRefreshList.PerformClick()
         Assert.Contains(Item(later), form.lstServices.Items.Cast(Of String)())
         Assert.Equal(1, form.lstServices.SelectedIndex)
+        ' Two processes at once have ended since the last item was chosen.
+        form.lstServices.SelectedIndex = form.lstServices.Items.Count - 1
+        For Each p As Process In {mine, later}
+            p.Kill()
+            p.WaitForExit()
+        Next
+        form.cmdRefreshList.PerformClick()
+        Assert.Equal(form.lstServices.Items.Count - 1, form.lstServices.SelectedIndex)
     End Sub
 
     <Fact>
@@ -116,12 +124,17 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
-    Public Sub TerminateWithNothingSelectedShowsTheErrorThenCannotClose()
+    Public Sub TerminateIgnoresNoSelectionAndShowsTheErrorThenCannotCloseForAnEndedProcess()
         form.lstServices.SelectedIndex = -1
+        form.cmdTerminate.PerformClick()
+        Assert.Empty(texts)
+        form.lstServices.SelectedIndex = form.lstServices.Items.IndexOf(Item(mine))
+        mine.Kill()
+        mine.WaitForExit()
         form.cmdTerminate.PerformClick()
         Assert.Equal(2, texts.Count)
         Assert.Matches("^Error: \S.* \(-?[1-9][0-9]*\)$", texts(0))
-        Assert.Equal("Cannot close ", texts(1))
+        Assert.Equal("Cannot close " & Item(mine), texts(1))
         Assert.False(form.IsDisposed)
     End Sub
 

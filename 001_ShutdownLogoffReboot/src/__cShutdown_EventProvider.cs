@@ -63,7 +63,7 @@ namespace Shutdown_Logoff_Reboot
             Monitor.Enter(this);
             try
             {
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = this.m_aEventSinkHelpers?.Count ?? 0;
                 for (int i = 0; i < count; i++)
                 {
                     __cShutdown_SinkHelper helper = (__cShutdown_SinkHelper)this.m_aEventSinkHelpers[i];
@@ -78,7 +78,7 @@ namespace Shutdown_Logoff_Reboot
                         {
                             Marshal.ReleaseComObject(this.m_ConnectionPoint);
                             this.m_ConnectionPoint = null;
-                            // If a remove runs after this, Count throws on the null list.
+                            // A remove that runs after this finds no list and does nothing.
                             this.m_aEventSinkHelpers = null;
                         }
                         break;
@@ -126,7 +126,7 @@ namespace Shutdown_Logoff_Reboot
             Monitor.Enter(this);
             try
             {
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = this.m_aEventSinkHelpers?.Count ?? 0;
                 for (int i = 0; i < count; i++)
                 {
                     __cShutdown_SinkHelper helper = (__cShutdown_SinkHelper)this.m_aEventSinkHelpers[i];

@@ -116,6 +116,9 @@ Friend Class frmMain
     Private Sub cmdTerminate_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdTerminate.Click
 
 
+        ' With nothing selected there is no process to end.
+        If lstServices.SelectedIndex = -1 Then Exit Sub
+
         ' A true result from KillProcess is treated as failure. The list is rebuilt only after a
         ' kill that did not fail.
         If cShutdown1.KillProcess(Microsoft.VisualBasic.Compatibility.VB6.GetItemData(lstServices, lstServices.SelectedIndex)) Then
@@ -142,11 +145,11 @@ Friend Class frmMain
 		'Get running processes
 		Call cShutdown1.GetProcesses()
 		
-		' If the old index is still inside the new list, it is kept. Otherwise one less is used.
+		' If the old index is still inside the new list, it is kept. Otherwise the last item is used.
 		If iCurrItem < lstServices.Items.Count Then
 			lstServices.SelectedIndex = iCurrItem
 		Else
-			lstServices.SelectedIndex = iCurrItem - 1
+			lstServices.SelectedIndex = lstServices.Items.Count - 1
 		End If
 		
 	End Sub
