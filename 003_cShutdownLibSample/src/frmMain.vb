@@ -73,14 +73,14 @@ Friend Class frmMain
             Select Case Me.cmbAction.SelectedIndex
 
                 Case 0
-                    cShutdown1.ShutDown(8, True)
+                    cShutdown1.ShutDown(Shutdown_Logoff_Reboot.eShutDownAction.waPOWEROFF, True)
                 Case 1
-                    cShutdown1.ShutDown(2, True)
+                    cShutdown1.ShutDown(Shutdown_Logoff_Reboot.eShutDownAction.waREBOOT, True)
                 Case 2
-                    cShutdown1.ShutDown(0, True)
+                    cShutdown1.ShutDown(Shutdown_Logoff_Reboot.eShutDownAction.waLOGOFF, True)
 
                 Case 3
-                    cShutdown1.SetSystemPowerState(1, True, False)
+                    cShutdown1.SetSystemPowerState(Shutdown_Logoff_Reboot.eSystemPowerState.waHIBERNATE, True, False)
                 Case 4
                     cShutdown1.LockComputer()
             End Select
@@ -163,10 +163,8 @@ Friend Class frmMain
         Dim rVal As Integer
         Dim i As Integer
         Dim sText As String = "*** This action will close all the processes then shutdown this PC! Save your documents before you continue!!! ***" & vbCrLf & vbCrLf & "Continue?"
-        ' Six is the Yes result of MsgBox.
-        Const vbYesButtonValue As Integer = 6
 
-        If MsgBox(sText, MsgBoxStyle.Information + MsgBoxStyle.YesNo) = vbYesButtonValue Then
+        If MsgBox(sText, MsgBoxStyle.Information + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             ' This works on the list as last shown, without refreshing it first.
             For i = 0 To Me.lstServices.Items.Count - 1
                 If Not NecessaryProcess(Microsoft.VisualBasic.Compatibility.VB6.GetItemString(lstServices, i)) Then
@@ -179,7 +177,7 @@ Friend Class frmMain
             Next i
 
             'Shutdown
-            cShutdown1.ShutDown(8, True)
+            cShutdown1.ShutDown(Shutdown_Logoff_Reboot.eShutDownAction.waPOWEROFF, True)
         End If
     End Sub
 
