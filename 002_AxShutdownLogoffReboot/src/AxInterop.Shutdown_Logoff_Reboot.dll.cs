@@ -140,9 +140,8 @@ namespace AxShutdown_Logoff_Reboot
 			// its own default for the optional key argument; the typed interface call needs an
 			// explicit string.
 			System.Reflection.MethodInfo initMethod = typeof(Shutdown_Logoff_Reboot._cShutdown).GetMethod("Init");
-			object ret = initMethod.Invoke(this.ocx, paramsArray);
 			// The cast throws if the control returns anything other than a boxed int.
-			return ((int)(ret));
+			return ((int)(initMethod.Invoke(this.ocx, paramsArray)));
 		}
 
 		public virtual int Init(string sKey)
@@ -319,18 +318,18 @@ namespace AxShutdown_Logoff_Reboot
 		/// </summary>
 		public virtual void Processes(string processName, int processID)
 		{
-			__cShutdown_ProcessesEvent event_Renamed = new __cShutdown_ProcessesEvent(processName, processID);
-			this.parent.RaiseOnProcesses(this.parent, event_Renamed);
+			__cShutdown_ProcessesEvent processesEvent = new __cShutdown_ProcessesEvent(processName, processID);
+			this.parent.RaiseOnProcesses(this.parent, processesEvent);
 		}
 
 		public virtual void Error(ref int errNum, ref string errDescription)
 		{
-			__cShutdown_ErrorEvent event_Renamed = new __cShutdown_ErrorEvent(errNum, errDescription);
-			this.parent.RaiseOnError(this.parent, event_Renamed);
+			__cShutdown_ErrorEvent errorEvent = new __cShutdown_ErrorEvent(errNum, errDescription);
+			this.parent.RaiseOnError(this.parent, errorEvent);
 			// Handlers may change the event object's fields; these writebacks return those changes
 			// through the ref parameters to the control that raised the error.
-			errNum = event_Renamed.errNum;
-			errDescription = event_Renamed.errDescription;
+			errNum = errorEvent.errNum;
+			errDescription = errorEvent.errDescription;
 		}
 	}
 
