@@ -17,12 +17,8 @@ namespace Shutdown_Logoff_Reboot
         /// </summary>
         private void Init()
         {
-            UCOMIConnectionPoint ppCP = null;
-            // These bytes form the same GUID as the __cShutdown event interface, in little-endian
-            // field order.
-            Guid riid = new Guid(new byte[] { 0x36, 0xc9, 0x95, 0x8d, 0x8b, 0xf2, 0xc6, 0x4e, 0x96, 0xa1, 0x70, 0x16, 0x20, 0x1a, 0x45, 0x16 });
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref riid, out ppCP);
-            this.m_ConnectionPoint = (UCOMIConnectionPoint)ppCP;
+            Guid riid = typeof(__cShutdown).GUID;
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref riid, out this.m_ConnectionPoint);
             this.m_aEventSinkHelpers = new ArrayList();
         }
 
@@ -41,10 +37,8 @@ namespace Shutdown_Logoff_Reboot
                     this.Init();
                 }
                 sinkHelper = new __cShutdown_SinkHelper();
-                int pdwCookie = 0;
                 // The cookie is stored so remove can Unadvise exactly this sink.
-                this.m_ConnectionPoint.Advise(sinkHelper, out pdwCookie);
-                sinkHelper.m_dwCookie = pdwCookie;
+                this.m_ConnectionPoint.Advise(sinkHelper, out sinkHelper.m_dwCookie);
                 sinkHelper.m_ProcessesDelegate = handler;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             }
@@ -105,9 +99,7 @@ namespace Shutdown_Logoff_Reboot
                     this.Init();
                 }
                 sinkHelper = new __cShutdown_SinkHelper();
-                int pdwCookie = 0;
-                this.m_ConnectionPoint.Advise(sinkHelper, out pdwCookie);
-                sinkHelper.m_dwCookie = pdwCookie;
+                this.m_ConnectionPoint.Advise(sinkHelper, out sinkHelper.m_dwCookie);
                 sinkHelper.m_ErrorDelegate = handler;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             }
