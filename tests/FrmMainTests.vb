@@ -1,7 +1,7 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' The window's jobs, through frmMain and AxcShutdown as the program joins them. Only processes that
+''' The window's actions, through frmMain and AxcShutdown as the program joins them. Only processes that
 ''' a test started itself are ever ended.
 ''' </summary>
 Public Class FrmMainTests
